@@ -1,5 +1,5 @@
 <%@ Page Language="vb" AutoEventWireup="false"
-    Inherits="LabResult_OutSideTest" CodeFile="OutSideResultAttachment.aspx.vb" %>
+    Inherits="LabResult_OutSideTest" CodeBehind="OutSideResultAttachment.aspx.vb" %>
 
 
 <!DOCTYPE html>
@@ -9,6 +9,12 @@
 <head>
     <title></title>
          <link href="../Css/Buttons.css" rel="stylesheet" />
+    <link href="../node_modules/jquery-ui-dist/jquery-ui.min.css" rel="stylesheet" />
+    <link href="../node_modules/datatables.net-dt/css/dataTables.dataTables.min.css" rel="stylesheet" />
+    <script src="../node_modules/jquery/dist/jquery.min.js" type="text/javascript"></script>
+    <script src="../node_modules/jquery-ui-dist/jquery-ui.min.js" type="text/javascript"></script>
+    <script src="../node_modules/datatables.net/js/dataTables.min.js" type="text/javascript"></script>
+    <script src="../Scripts/Common.js" type="text/javascript"></script>
       <script type="text/javascript">
           $(document).keydown(function (e) {
               if (e.shiftKey && e.altKey && e.keyCode == 82) { $("[id$=btnSearch]").click(); }
@@ -715,6 +721,7 @@
             <ContentTemplate>
                 <input type="hidden" id="hidHideResultRight" runat="server" />
                 <input type="hidden" id="hidStatus" runat="server" />
+                <input type="hidden" id="hdnsubptcode" />
                         <head>
                 <link href="../css/Buttons.css" type="text/css" rel="stylesheet" />
                         </head> 
@@ -812,6 +819,9 @@
                                                     First Name
                                                 </th>
                                                 <th style="">
+                                                    Out Lab
+                                                </th>
+                                                <th style="">
                                                     PtId
                                                 </th>
                                                 <th style="">
@@ -854,6 +864,7 @@
                                     <td style="">
                                         <%# Container.ItemIndex + 1 %>
                                         <input id="hidSlno" runat="server" type="hidden" value='<%# Container.ItemIndex + 1 %>' />
+                                        <input type="hidden" class="hdnBmcslno" value='<%# Container.DataItem("bmc_slno") %>' />
                                     </td>
                                     <td style="">
                                         <%# Container.DataItem("bm_no") %>

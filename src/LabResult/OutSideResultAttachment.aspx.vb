@@ -145,7 +145,7 @@ Partial Class LabResult_OutSideTest
     Protected Sub btnSearchAttached_ServerClick(sender As Object, e As EventArgs) Handles btnSearchAttached.ServerClick
         LoadRpeater("A")
     End Sub
-    <WebMethod()>
+    <WebMethod(EnableSession:=True)>
     Public Shared Function SaveEnteredChecked(ByVal paramData As Dictionary(Of String, String)) As Integer
         Dim _genFn As New GenFunction()
         Dim slno As String = ""
@@ -166,6 +166,28 @@ Partial Class LabResult_OutSideTest
         Catch ex As Exception
             _genFn.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
             Return 0
+        End Try
+    End Function
+    <WebMethod(EnableSession:=True)>
+    Public Shared Function SaveAttachStatusCount(ByVal billNo As String, ByVal ptno As String, ByVal bmcslno As String, ByVal subpdcode As String) As String
+        Dim _genFn As New GenFunction()
+        Try
+            _genFn.CheckSession()
+            Return New LabResultBLL().SaveAttachStatus(billNo, ptno, bmcslno, subpdcode) & " Test(s) Attached"
+        Catch ex As Exception
+            _genFn.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
+            Return "Error on attach"
+        End Try
+    End Function
+    <WebMethod(EnableSession:=True)>
+    Public Shared Function UpdateTaskStatusCount(ByVal billNo As String, ByVal ptno As String, ByVal bmcslno As String, ByVal subpdcode As String) As String
+        Dim _genFn As New GenFunction()
+        Try
+            _genFn.CheckSession()
+            Return New LabResultBLL().UpdateTaskStatus(billNo, ptno, bmcslno, subpdcode) & " Task(s) Updated"
+        Catch ex As Exception
+            _genFn.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
+            Return "Error on task update"
         End Try
     End Function
     Public Sub FillProcedures(Optional CalFrm As Char = "N")

@@ -38,7 +38,7 @@ daemon off; pid $run/nginx.pid; error_log $run/nginx-error.log;
 events {}
 http {
   client_body_temp_path $run; fastcgi_temp_path $run; proxy_temp_path $run; uwsgi_temp_path $run; scgi_temp_path $run;
-  access_log off;
+  access_log off; charset utf-8;
   server {
     listen 127.0.0.1:$PORT; root $top/src;
     location / { fastcgi_pass 127.0.0.1:$FCGI_PORT; include /etc/nginx/fastcgi_params; fastcgi_param PATH_INFO "";
@@ -65,7 +65,9 @@ case "${1:-}" in
   test)
     PORT=${PORT:-8090} FCGI_PORT=${FCGI_PORT:-9010}
     build; database fresh; trap stop EXIT; site
-    SITE_URL="http://127.0.0.1:$PORT/" LAB_DB="${db// /;}" dotnet test "$top/tests/Tests.vbproj" -nologo ;;
+    rc=0; SITE_URL="http://127.0.0.1:$PORT/" dotnet test "$top/tests/Tests.vbproj" -nologo | tee "$run/test.log" || rc=$?
+    sed -n 's/.*Failed: *\([0-9]*\), Passed: *\([0-9]*\),.*/tests: \2 passed, \1 failed/p' "$run/test.log"
+    exit $rc ;;
   start)
     PORT=${PORT:-8080} FCGI_PORT=${FCGI_PORT:-9000}
     build; database; trap stop EXIT; site

@@ -107,10 +107,15 @@ Public Class Site
                     Try
                         Return title.Displayed AndAlso False
                     Catch ex As StaleElementReferenceException
-                        Return True
+                        Return Idle(driver)
                     End Try
                 End Function)
     End Sub
+
+    ''' <summary>No partial postback is under way.</summary>
+    Public Shared Function Idle(driver As IWebDriver) As Boolean
+        Return Not CBool(CType(driver, IJavaScriptExecutor).ExecuteScript("return Sys.WebForms.PageRequestManager.getInstance().get_isInAsyncPostBack()"))
+    End Function
 
     Public Shared Function ListedIn(driver As IWebDriver) As String
         Return String.Join(",", driver.FindElements(By.CssSelector(".hdnBmcslno")).Select(Function(e) e.GetDomProperty("value")))

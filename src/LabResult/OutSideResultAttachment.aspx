@@ -124,7 +124,7 @@
     </script>
      <script type="text/javascript">
          $(document).ready(function () {
-             $('#btnAttachTask').click(function () {
+             $(document).on('click', '#btnAttachTask', function () {
 
                  var LastSellDetails = [];
 
@@ -170,7 +170,7 @@
                      });
                  }
              });
-             $('#btnViewTask').click(function () {
+             $(document).on('click', '#btnViewTask', function () {
 
                  var LastSellDetails = [];
 

@@ -3,7 +3,6 @@
 set -euo pipefail
 top=$(cd "$(dirname "$0")" && pwd)
 run=$top/.run
-export MONO_IOMAP=all
 db="host=127.0.0.1 port=5432 dbname=outside_result user=labapp password=labapp"
 
 install() {
@@ -47,7 +46,6 @@ http {
 }
 CONF
   nginx -c "$run/nginx.conf" &
-  echo $! > "$run/nginx.pid.main"
   for _ in $(seq 60); do
     curl -s -o /dev/null "http://127.0.0.1:$PORT/Login.aspx" && return 0
     sleep 2
@@ -56,7 +54,7 @@ CONF
 }
 
 stop() {
-  for f in "$run"/fastcgi.pid "$run"/nginx.pid.main; do [ -f "$f" ] && kill "$(cat "$f")" 2>/dev/null; rm -f "$f"; done
+  for f in "$run"/fastcgi.pid "$run"/nginx.pid; do [ -f "$f" ] && kill "$(cat "$f")" 2>/dev/null; rm -f "$f"; done
   return 0
 }
 

@@ -36,7 +36,7 @@ function GetBIllNumber(input) {
 }
 
 function GetPatientNumber(input) {
-    input.value = $.trim(input.value).toUpperCase();
+    GetBIllNumber(input);
 }
 
 // Wires the procedure-group box: its ticks follow #hdnNSCode ('P1','P2'), which Ok writes.
@@ -56,8 +56,7 @@ function BindNurseStations() {
         box.find('li').each(function () { Tick($(this), all); });
     });
     box.on('click.groups', '#btnNurseOk', function () {
-        $('#hdnNSCode').val(box.find('li').filter(function () { return $(this).find('input').prop('checked'); })
-            .map(function () { return "'" + $(this).attr('data-nscode') + "'"; }).get().join(','));
+        $('#hdnNSCode').val(TickedGroups().map(function () { return "'" + $(this).attr('data-nscode') + "'"; }).get().join(','));
         SetWaterMark();
         CloseShowMenudiv();
     });
@@ -71,6 +70,9 @@ function Tick(item, ticked) {
 
 // The group box shows the names of the ticked groups, its placeholder when none.
 function SetWaterMark() {
-    $('#txtNursestation').val($('#divNurseStationSel li').filter(function () { return $(this).find('input').prop('checked'); })
-        .map(function () { return $.trim($(this).text()); }).get().join(', '));
+    $('#txtNursestation').val(TickedGroups().map(function () { return $.trim($(this).text()); }).get().join(', '));
+}
+
+function TickedGroups() {
+    return $('#divNurseStationSel li').filter(function () { return $(this).find('input').prop('checked'); });
 }

@@ -32,9 +32,24 @@ Public Class PageTests
     <InlineData("txtBillNo", "B001", "1")>
     <InlineData("txtPtNo", "pt002", "2")>
     <InlineData("txtserviceno", "S1002", "2")>
+    <InlineData("hdnNSCode", "'P1','P3'", "1")>
     Public Sub SearchNarrowsTheList(field As String, value As String, expected As String)
         If field = "txtFrmDate" Then value = Date.Today.AddDays(CInt(value)).ToString("dd/MM/yyyy")
         Assert.Equal(expected, Site.Listed(user.PostBack("btnSearch", field, value)))
+    End Sub
+
+    <Fact>
+    Public Sub GroupsTickedAreTheSessionsOwn()
+        ' The session keeps the groups it opened with (P10, P2); P1, given after, stays unticked though P10 holds its code.
+        Site.Db("INSERT INTO procedure_group VALUES ('P10', 'SEROLOGY', 'LR'); UPDATE user_procedure_group SET pg_code = 'P10' WHERE pg_code = 'P1'")
+        Try
+            Dim other As New Site()
+            other.SignIn()
+            Site.Db("INSERT INTO user_procedure_group VALUES ('LAB1', 'P1')")
+            Assert.Contains("data-Nscode=P1><a href='#' ><input type='checkbox'  id=", other.Open(Site.PagePath))
+        Finally
+            Site.Db("DELETE FROM user_procedure_group WHERE pg_code IN ('P1', 'P10'); DELETE FROM procedure_group WHERE pg_code = 'P10'; INSERT INTO user_procedure_group VALUES ('LAB1', 'P1')")
+        End Try
     End Sub
 
     <Theory>

@@ -77,7 +77,7 @@ Partial Class LabResult_OutSideTest
 
         Try
             _genFn.CheckSession()
-            Dim FrmDate, ToDate As DateTime
+            Dim FrmDate As DateTime, ToDate As DateTime = Date.Today
             Dim LBL As New LabResultBLL
             If txtPtNo.Value.Trim.Length > 0 Then
                 Dim objpatbll As PatientBLL = New PatientBLL
@@ -104,9 +104,10 @@ Partial Class LabResult_OutSideTest
             dtResultList = LBL.GetOutSideTest(Session("LbCode"), FrmDate, ToDate, Type, txtPtNo.Value.Trim, txtBillNo.Value.Trim, txtserviceno.Value.Trim)
             Dim dtResult As DataTable = New DataTable()
             If (dtResultList.Rows.Count > 0) Then
-                If hdnNSCode.Value.Trim.Length > 0 Then
-                    If dtResultList.Select("PG_CODE IN (" & hdnNSCode.Value & ")").Count > 0 Then
-                        dtResult = dtResultList.Select("PG_CODE IN (" & hdnNSCode.Value & ")").CopyToDataTable()
+                Dim NSCodes As String = String.Join(",", hdnNSCode.Value.Split(","c).Intersect(CStr(Session("PgCode")).Split(","c)))
+                If NSCodes.Length > 0 Then
+                    If dtResultList.Select("PG_CODE IN (" & NSCodes & ")").Count > 0 Then
+                        dtResult = dtResultList.Select("PG_CODE IN (" & NSCodes & ")").CopyToDataTable()
                         dtResultList = dtResult
                     Else
                         dtResultList = New DataTable()
@@ -214,7 +215,7 @@ Partial Class LabResult_OutSideTest
             NSstr &= "<div style='width:100%;box-sizing:border-box;height:390px;overflow-y:auto'>"
             For Each dr As DataRow In dtPG.Select("", "PGC_DESC")
                 If hdnNSCode.Value <> "" Then
-                    If hdnNSCode.Value.Contains(dr("PG_CODE").ToString()) Then
+                    If hdnNSCode.Value.Contains("'" & dr("PG_CODE").ToString() & "'") Then
                         active = " class='Active' "
                         chcked = " checked='checked' "
                         ActNSCode = ActNSCode & dr("PG_CODE") & ","

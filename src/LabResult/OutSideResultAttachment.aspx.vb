@@ -30,7 +30,7 @@ Partial Class LabResult_OutSideTest
                     FillProcedures()
                 End If
                 LoadRights()
-                LoadRpeater("U")
+                LoadRepeater("U")
             Catch ex As Exception
                 Dim _genFn As GenFunction = New GenFunction()
                 _genFn.RunScript(Me, "ShowError('Error','Something wrong happened ');", True)
@@ -49,7 +49,7 @@ Partial Class LabResult_OutSideTest
 
 
     Protected Sub btnSearch_ServerClick(sender As Object, e As EventArgs) Handles btnSearch.ServerClick
-        LoadRpeater("U")
+        LoadRepeater("U")
     End Sub
     Private Sub Clear()
         RptOutsideList.DataSource = Nothing
@@ -73,7 +73,7 @@ Partial Class LabResult_OutSideTest
         Clear()
 
     End Sub
-    Private Sub LoadRpeater(Type As Char)
+    Private Sub LoadRepeater(Type As Char)
 
         Try
             _genFn.CheckSession()
@@ -144,7 +144,7 @@ Partial Class LabResult_OutSideTest
     End Sub
 
     Protected Sub btnSearchAttached_ServerClick(sender As Object, e As EventArgs) Handles btnSearchAttached.ServerClick
-        LoadRpeater("A")
+        LoadRepeater("A")
     End Sub
     <WebMethod(EnableSession:=True)>
     Public Shared Function SaveEnteredChecked(ByVal paramData As Dictionary(Of String, String)) As Integer

@@ -32,7 +32,6 @@ Partial Class LabResult_OutSideTest
                 LoadRights()
                 LoadRepeater("U")
             Catch ex As Exception
-                Dim _genFn As GenFunction = New GenFunction()
                 _genFn.RunScript(Me, "ShowError('Error','Something wrong happened ');", True)
             End Try
         Else
@@ -42,8 +41,7 @@ Partial Class LabResult_OutSideTest
     Private Sub LoadRights()
 
         Dim objRgbll As MenuBLL = New MenuBLL()
-        Dim dtMenuData As DataTable = New DataTable()
-        dtMenuData = objRgbll.GetUserMenuData(Session("HoCode"), Session("UserCode"), Session("UserName"), "LR", "S", "")
+        Dim dtMenuData As DataTable = objRgbll.GetUserMenuData(Session("HoCode"), Session("UserCode"), Session("UserName"), "LR", "S", "")
         ViewState("Rights") = dtMenuData
     End Sub
 
@@ -60,12 +58,10 @@ Partial Class LabResult_OutSideTest
         txtToDate.Value = Date.Now.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture)
     End Sub
     Public Function NullCheck(myValue As Object) As String
-        Dim Date1 As String
-        If (IsDBNull(myValue)) Then
+        If IsDBNull(myValue) Then
             Return ""
         Else
-            Date1 = CType((myValue), DateTime).ToString("dd/MM/yyyy hh:mm:ss tt", CultureInfo.InvariantCulture)
-            Return Date1
+            Return CType(myValue, DateTime).ToString("dd/MM/yyyy hh:mm:ss tt", CultureInfo.InvariantCulture)
         End If
     End Function
 
@@ -100,22 +96,18 @@ Partial Class LabResult_OutSideTest
                 txtFrmDate.Focus()
                 Exit Sub
             End If
-            Dim dtResultList As DataTable = New DataTable()
-            dtResultList = LBL.GetOutSideTest(Session("LbCode"), FrmDate, ToDate, Type, txtPtNo.Value.Trim, txtBillNo.Value.Trim, txtserviceno.Value.Trim)
-            Dim dtResult As DataTable = New DataTable()
+            Dim dtResultList As DataTable = LBL.GetOutSideTest(Session("LbCode"), FrmDate, ToDate, Type, txtPtNo.Value.Trim, txtBillNo.Value.Trim, txtserviceno.Value.Trim)
             If (dtResultList.Rows.Count > 0) Then
                 Dim NSCodes As String = String.Join(",", hdnNSCode.Value.Split(","c).Intersect(CStr(Session("PgCode")).Split(","c)))
                 If NSCodes.Length > 0 Then
                     If dtResultList.Select("PG_CODE IN (" & NSCodes & ")").Count > 0 Then
-                        dtResult = dtResultList.Select("PG_CODE IN (" & NSCodes & ")").CopyToDataTable()
-                        dtResultList = dtResult
+                        dtResultList = dtResultList.Select("PG_CODE IN (" & NSCodes & ")").CopyToDataTable()
                     Else
                         dtResultList = New DataTable()
                     End If
                 Else
                     If dtResultList.Select("PG_CODE IN (" & Session("PgCode") & ")").Count > 0 Then
-                        dtResult = dtResultList.Select("PG_CODE IN (" & Session("PgCode") & ")").CopyToDataTable()
-                        dtResultList = dtResult
+                        dtResultList = dtResultList.Select("PG_CODE IN (" & Session("PgCode") & ")").CopyToDataTable()
                     Else
                         dtResultList = New DataTable()
                     End If
@@ -192,14 +184,12 @@ Partial Class LabResult_OutSideTest
         End Try
     End Function
     Public Sub FillProcedures(Optional CalFrm As Char = "N")
-        Dim dtPG As DataTable = New DataTable()
+        Dim dtPG As DataTable
         Dim dtpgBll As LabResultBLL = New LabResultBLL()
         Dim NSstr As String = ""
         Dim active, chcked As String
         active = ""
         chcked = ""
-        NSstr = ""
-        dtPG.Clear()
         Dim i As Integer = 0
         Dim ActNSCode As String = ""
         dtPG = dtpgBll.GetProcedureGroups(Request("Module"), Session("UserCode"))

@@ -94,8 +94,6 @@
             $("#divNurseStationSel").hide();
         };
         function ReloadPatientDetails(Item) {
-            var itmArr = [];
-
             var nsCode = $(Item).attr('data-nscode');
 
             $("#hdnNSCode").val(nsCode);
@@ -126,9 +124,9 @@
          $(document).ready(function () {
              $(document).on('click', '#btnAttachTask', function () {
 
-                 var LastSellDetails = [];
+                 var CheckedSlnos = [];
 
-                 $(".chkEntered:checked").each(function (i) { LastSellDetails.push($(this).parent().parent().find('.hdnBmcslno').val()); $("#hdnSaveTask").val(1); });
+                 $(".chkEntered:checked").each(function (i) { CheckedSlnos.push($(this).parent().parent().find('.hdnBmcslno').val()); $("#hdnSaveTask").val(1); });
 
                  if ($("#hdnSaveTask").val() == '0') {
                      $("#dialog").dialog("close");
@@ -137,15 +135,15 @@
                      return false;
 
                  }
-                 if (LastSellDetails.length == 0) {
+                 if (CheckedSlnos.length == 0) {
                      $("#dialog").dialog("close");
                      $('#DialogDiv').css('display', 'none');
                      window.parent.ShowAlert("Please Click Save To Update")
                      return false;
                  }
-                 if (LastSellDetails.length > 0) {
+                 if (CheckedSlnos.length > 0) {
                      var list = JSON.stringify({
-                         billNo: $('#txtBillNo').val(), ptno: $('#txtPtNo').val(), bmcslno: LastSellDetails[0], subpdcode: $("#hdnsubptcode").val()
+                         billNo: $('#txtBillNo').val(), ptno: $('#txtPtNo').val(), bmcslno: CheckedSlnos[0], subpdcode: $("#hdnsubptcode").val()
                      });
                      $.ajax({
                          type: "POST",
@@ -172,9 +170,9 @@
              });
              $(document).on('click', '#btnViewTask', function () {
 
-                 var LastSellDetails = [];
+                 var CheckedSlnos = [];
 
-                 $(".chkChecked:checked").each(function (i) { LastSellDetails.push($(this).parent().parent().find('.hdnBmcslno').val()); $("#hdnSaveTask").val(1); });
+                 $(".chkChecked:checked").each(function (i) { CheckedSlnos.push($(this).parent().parent().find('.hdnBmcslno').val()); $("#hdnSaveTask").val(1); });
 
                  if ($("#hdnSaveTask").val() == '0') {
                      $("#dialog").dialog("close");
@@ -182,16 +180,16 @@
                      return false;
 
                  }
-                 if (LastSellDetails.length == 0) {
+                 if (CheckedSlnos.length == 0) {
                      $("#dialog").dialog("close");
                      $('#DialogDiv').css('display', 'none');
 
                      alert("Please Click View Task To Attach When Pressing Upload Patient Info");
                      return false;
                  }
-                 if (LastSellDetails.length > 0) {
+                 if (CheckedSlnos.length > 0) {
                      var list = JSON.stringify({
-                         billNo: $('#txtBillNo').val(), ptno: $('#txtPtNo').val(), bmcslno: LastSellDetails[0], subpdcode: $("#hdnsubptcode").val()
+                         billNo: $('#txtBillNo').val(), ptno: $('#txtPtNo').val(), bmcslno: CheckedSlnos[0], subpdcode: $("#hdnsubptcode").val()
                      });
                      $.ajax({
                          type: "POST",
